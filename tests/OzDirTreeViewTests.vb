@@ -137,6 +137,11 @@ Public Class OzDirTreeViewTests
         _Click(_TV, _K)
         Assert.Equal("C:\click\k", _Clicks.Single().SelectedDirectory)
         Assert.False(_K.IsExpanded)
+        ' An open node clicked again after another node stays open.
+        _Click(_TV, _K)
+        _Click(_TV, _K.Parent)
+        _Click(_TV, _K)
+        Assert.True(_K.IsExpanded)
     End Sub
 
     <Fact> Public Sub FolderShortcutShowsExpandsAndReportsItsTarget()
@@ -247,6 +252,41 @@ Public Class OzDirTreeViewTests
         Assert.Equal(_TV.GetNodeCount(True), _DTV.GetNodeCount(True))
         _DTV.Width += 50
         Assert.Equal(20, _DTV.Controls.Find("_FLP", True)(0).Height)
+    End Sub
+
+    '****** Rules the jobs rest on ******
+
+    <Fact> Public Sub SelectedDirectoryIgnoresEmptyInputAndEachDriveKeepsItsFolder()
+        _MkTree("C:\navr", "n")
+        Dim _DTV = _Show()
+        _DTV.OzSelectedDirectory = "C:\navr\n"
+        _DTV.OzSelectedDirectory = Nothing
+        _DTV.OzSelectedDirectory = ""
+        Assert.Equal("C:\navr\n", _DTV.OzSelectedDirectory)
+        Assert.Equal("C:\navr\n", _DTV.SelectedNode.FullPath)
+        ' A drive with no folder chosen yet opens at its root.
+        _DTV.OzSelectedDrive = "D"
+        Assert.Equal("D:", _DTV.Nodes(0).Text)
+        Assert.Equal("D:\", _Inner(_DTV)._OzSelectedDirectory)
+        _DTV.OzSelectedDrive = "C"
+        Assert.Equal("C:\navr\n", _DTV.SelectedNode.FullPath)
+    End Sub
+
+    <Fact> Public Sub HistoryKeepsTwentyMostUsedFirstInCodePage932AndSkipsShortPaths()
+        Dim _Enc As Text.Encoding = Text.Encoding.GetEncoding(932)
+        _MkTree("C:\histr", "日本")
+        File.WriteAllLines(_Hist, (From _N In Enumerable.Range(1, 20) Select (_N + 1) & ",C:\histr\f" & _N).ToArray(), _Enc)
+        Dim _DTV = _Show()
+        _DTV.OzSelectedDirectory = "C:\histr\日本"
+        _Menu(_DTV)(0).PerformClick()
+        Dim _Lines = File.ReadAllLines(_Hist, _Enc)
+        Assert.Equal(20, _Lines.Length)
+        Assert.Equal("21,C:\histr\f20", _Lines(0))
+        Assert.Equal("1,C:\histr\日本", _Lines(19))
+        Assert.DoesNotContain("2,C:\histr\f1", _Lines)
+        _DTV.SelectedNode = _DTV.Nodes(0)
+        _Menu(_DTV)(0).PerformClick()
+        Assert.Equal(_Lines, File.ReadAllLines(_Hist, _Enc))
     End Sub
 
 End Class
