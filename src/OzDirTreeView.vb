@@ -40,9 +40,9 @@ Partial Public Class OzDirTreeView
             Else
                 Dim _Str As String = _SelDir.Substring(0, 1).ToUpper
                 '選択ディレクトリリストを更新
-                _DctDrvDir(_SelDrv) = _SelDir
+                _DctDrvDir(_Str) = _SelDir
                 If _Str <> _SelDrv Then
-                    Select Case _SelDrv
+                    Select Case _Str
                         Case "A"
                             _B_A.Checked = True
                         Case "B"
