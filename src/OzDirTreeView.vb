@@ -243,8 +243,8 @@ Partial Public Class OzDirTreeView
             Return _SelDir
         End Get
         Set(ByVal value As String)
-            ' Unlike the other members, failures here, such as a letter with no button or a tree
-            ' with no selected node, are swallowed without reaching _LogOut.
+            ' Failures here, such as a letter with no button or a tree with no selected node, are
+            ' logged, and _SelDir is set back to the directory the tree holds.
             Try
                 ' Ignored while the inner tree does not exist yet and for Nothing or empty input.
                 If _TV Is Nothing OrElse value Is Nothing OrElse value = "" Then
@@ -265,6 +265,8 @@ Partial Public Class OzDirTreeView
                 _TV._OzSelectedDirectory = CStr(_Val)
                 _TV.SelectedNode.EnsureVisible()
             Catch ex As Exception
+                _SelDir = _TV._OzSelectedDirectory
+                _LogOut(ex)
             End Try
         End Set
     End Property

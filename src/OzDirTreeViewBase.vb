@@ -515,81 +515,44 @@ Public Class OzDirTreeViewBase
 
             ' ソートされたループ
             For Each _WkDirPth In _ArrayTmp
-                ' The list is sorted by full path, so the folders, shortcuts and zips of one
-                ' parent interleave by name rather than by kind.
-                _WkExt = Path.GetExtension(_WkDirPth).ToLower
+                ' Each entry is read on its own: one that cannot be read, such as a corrupt zip or a
+                ' folder without access, is left out and the others are still listed.
+                Try
+                    ' The list is sorted by full path, so the folders, shortcuts and zips of one
+                    ' parent interleave by name rather than by kind.
+                    _WkExt = Path.GetExtension(_WkDirPth).ToLower
 
-                If Directory.Exists(_WkDirPth) Then
-                    ' ディレクトリの表示
+                    If Directory.Exists(_WkDirPth) Then
+                        ' ディレクトリの表示
 
-                    ' ディレクトリのセット
-                    If _ChkDir(_WkDirPth) = False Then Continue For
+                        ' ディレクトリのセット
+                        If _ChkDir(_WkDirPth) = False Then Continue For
 
-                    ' ノードの追加・リストに追加
-                    _NdTopl = _AddNode(_SelNode.FullPath & "\" & Path.GetFileName(_WkDirPth), _WkDirPth, 0)
+                        ' ノードの追加・リストに追加
+                        _NdTopl = _AddNode(_SelNode.FullPath & "\" & Path.GetFileName(_WkDirPth), _WkDirPth, 0)
 
-                    ' リダイレクトディレクトリの場合、リストに追加
-                    If _SelNode.FullPath <> _SelNode.Tag Then _DctRedirect.Add(_NdTopl.FullPath, _WkDirPth)
+                        ' リダイレクトディレクトリの場合、リストに追加
+                        If _SelNode.FullPath <> _SelNode.Tag Then _DctRedirect.Add(_NdTopl.FullPath, _WkDirPth)
 
-                    ' 子ディレクトリのエントリを設定
-                    EnuDir = My.Computer.FileSystem.GetDirectories(_WkDirPth)
+                        ' 子ディレクトリのエントリを設定
+                        EnuDir = My.Computer.FileSystem.GetDirectories(_WkDirPth)
 
-                    ' 子ディレクトリの存在するディレクトリに[+]を表示 (*..._ListMakeに存在しないノードならすべてのディレクトリをカウントしていまう)
-                    If EnuDir.Count > 0 Then
-                        ' A "_Dummy" child only makes the [+] appear. _MakSubNode clears it before
-                        ' adding the real children on expansion.
-                        _Fnd = 0
-                        For Each EachDir In EnuDir
-                            If _EnbThumb = False AndAlso EachDir.EndsWith("thumbs") Then Continue For
-                            _Fnd += 1
-                        Next
-                        If _Fnd > 0 Then
-                            _NdTopl.Nodes.Add("_Dummy")
-                        End If
-                    Else
-                        ' A folder with no subfolders still gets a [+] if it holds a shortcut to
-                        ' an existing folder.
-                        For Each EachLnk In My.Computer.FileSystem.GetFiles(_WkDirPth, FileIO.SearchOption.SearchTopLevelOnly, "*.lnk")
-                            ' ショートカットである
-                            LnkSht = _Shell.CreateShortcut(EachLnk)
-                            LnkDir = LnkSht.TargetPath
-                            ' ディレクトへのショートカットなら
-                            If Directory.Exists(LnkDir) Then
+                        ' 子ディレクトリの存在するディレクトリに[+]を表示 (*..._ListMakeに存在しないノードならすべてのディレクトリをカウントしていまう)
+                        If EnuDir.Count > 0 Then
+                            ' A "_Dummy" child only makes the [+] appear. _MakSubNode clears it before
+                            ' adding the real children on expansion.
+                            _Fnd = 0
+                            For Each EachDir In EnuDir
+                                If _EnbThumb = False AndAlso EachDir.EndsWith("thumbs") Then Continue For
+                                _Fnd += 1
+                            Next
+                            If _Fnd > 0 Then
                                 _NdTopl.Nodes.Add("_Dummy")
-                                Exit For
                             End If
-                        Next
-                    End If
-
-                ElseIf _WkExt = ".lnk" AndAlso File.Exists(_WkDirPth) Then
-                    ' ショートカットがある
-                    _NdTopl = _AddNode(_SelNode.FullPath & "\[" & Path.GetFileName(_WkDirPth) & "]", _WkDirPth, 1)
-
-                    ' ショートカット先ディレクトリの取得
-                    LnkSht = _Shell.CreateShortcut(_WkDirPth)
-                    LnkDir = LnkSht.TargetPath
-
-                    ' リダイレクトディレクトリとしてリストに追加
-                    _DctRedirect.Add(_NdTopl.FullPath, LnkDir)
-
-                    ' 子ディレクトリのエントリを設定
-                    EnuDir = My.Computer.FileSystem.GetDirectories(LnkDir)
-
-                    ' 子ディレクトリの存在するディレクトリに[+]を表示 (*..._ListMakeに存在しないノードならすべてのディレクトリをカウントしていまう)
-                    If EnuDir.Count > 0 Then
-                        _Fnd = 0
-                        For Each EachDir In EnuDir
-                            If _EnbThumb = False AndAlso EachDir.EndsWith("thumbs") Then Continue For
-                            _Fnd += 1
-                        Next
-                        If _Fnd > 0 Then
-                            _NdTopl.Nodes.Add("_Dummy")
-                        End If
-                    Else
-                        ' Failures while reading the target's shortcuts are ignored here, so the
-                        ' node simply gets no [+].
-                        Try
-                            For Each EachLnk In My.Computer.FileSystem.GetFiles(LnkDir, FileIO.SearchOption.SearchTopLevelOnly, "*.lnk")
+                        Else
+                            ' A folder with no subfolders still gets a [+] if it holds a shortcut to
+                            ' an existing folder.
+                            For Each EachLnk In My.Computer.FileSystem.GetFiles(_WkDirPth, FileIO.SearchOption.SearchTopLevelOnly, "*.lnk")
                                 ' ショートカットである
                                 LnkSht = _Shell.CreateShortcut(EachLnk)
                                 LnkDir = LnkSht.TargetPath
@@ -599,49 +562,94 @@ Public Class OzDirTreeViewBase
                                     Exit For
                                 End If
                             Next
-                        Catch ex As Exception
+                        End If
 
-                        End Try
-                    End If
+                    ElseIf _WkExt = ".lnk" AndAlso File.Exists(_WkDirPth) Then
+                        ' ショートカットがある
+                        _NdTopl = _AddNode(_SelNode.FullPath & "\[" & Path.GetFileName(_WkDirPth) & "]", _WkDirPth, 1)
 
-                ElseIf _EnbZip = True AndAlso _WkExt = ".zip" Then
-                    ' zipファイル
-                    _WkNode = _AddNode(_SelNode.FullPath & "\[" & Path.GetFileName(_WkDirPth) & "]", _WkDirPth, 3)
+                        ' ショートカット先ディレクトリの取得
+                        LnkSht = _Shell.CreateShortcut(_WkDirPth)
+                        LnkDir = LnkSht.TargetPath
 
-                    ' ディレクトリ階層作り直し用変数
-                    _ListMake.Add(_WkNode.FullPath)
-                    ' The zip node and each entry folder go into _ListMake, so BeforeExpand never
-                    ' scans them as folders. The archive's whole folder tree is built here in one
-                    ' pass. Dictionary.Add throws on a key already present, and the outer handler
-                    ' then ends this listing.
-                    _DctRedirect.Add(_WkNode.FullPath, _WkDirPth & "::\")
+                        ' リダイレクトディレクトリとしてリストに追加
+                        _DctRedirect.Add(_NdTopl.FullPath, LnkDir)
 
-                    ' zip読み込み
-                    _Zip = Ionic.Zip.ZipFile.Read(_WkDirPth, _Opt)
+                        ' 子ディレクトリのエントリを設定
+                        EnuDir = My.Computer.FileSystem.GetDirectories(LnkDir)
 
-                    ' _Opt decodes entry names as Shift_JIS, as set in the constructor.
-                    If _Zip Is Nothing = False Then
-                        ' 下位ディレクトリを展開
-                        For Each _ZipCurrent In _Zip
-                            If _ZipCurrent IsNot Nothing AndAlso _ZipCurrent.IsDirectory Then
-                                'ディレクトリ名の取得
-                                ReWkDirDwn = _ZipCurrent.FileName.Replace("/", "\").Substring(_ZipCurrent.FileName.IndexOf("\") + 1)
-                                ' Directory entries end with a separator, which is dropped before
-                                ' the path goes to _AddNode. When the name holds no backslash,
-                                ' IndexOf gives -1 and the whole name is kept. For example,
-                                ' "docs/img/" becomes "docs\img", nested as "img" under "docs".
-                                If ReWkDirDwn <> "" Then
-                                    ReWkDirDwn = ReWkDirDwn.Substring(0, ReWkDirDwn.Length - 1)
-                                    _NdTopl = _AddNode(_WkNode.FullPath & "\" & ReWkDirDwn, _WkDirPth, 3)
-
-                                    ' ディレクトリ階層作り直し用変数
-                                    _ListMake.Add(_NdTopl.FullPath)
-                                    _DctRedirect.Add(_NdTopl.FullPath, _WkDirPth & "::" & ReWkDirDwn)
-                                End If
+                        ' 子ディレクトリの存在するディレクトリに[+]を表示 (*..._ListMakeに存在しないノードならすべてのディレクトリをカウントしていまう)
+                        If EnuDir.Count > 0 Then
+                            _Fnd = 0
+                            For Each EachDir In EnuDir
+                                If _EnbThumb = False AndAlso EachDir.EndsWith("thumbs") Then Continue For
+                                _Fnd += 1
+                            Next
+                            If _Fnd > 0 Then
+                                _NdTopl.Nodes.Add("_Dummy")
                             End If
-                        Next
+                        Else
+                            ' Failures while reading the target's shortcuts are ignored here, so the
+                            ' node simply gets no [+].
+                            Try
+                                For Each EachLnk In My.Computer.FileSystem.GetFiles(LnkDir, FileIO.SearchOption.SearchTopLevelOnly, "*.lnk")
+                                    ' ショートカットである
+                                    LnkSht = _Shell.CreateShortcut(EachLnk)
+                                    LnkDir = LnkSht.TargetPath
+                                    ' ディレクトへのショートカットなら
+                                    If Directory.Exists(LnkDir) Then
+                                        _NdTopl.Nodes.Add("_Dummy")
+                                        Exit For
+                                    End If
+                                Next
+                            Catch ex As Exception
+
+                            End Try
+                        End If
+
+                    ElseIf _EnbZip = True AndAlso _WkExt = ".zip" Then
+                        ' zipファイル
+                        _WkNode = _AddNode(_SelNode.FullPath & "\[" & Path.GetFileName(_WkDirPth) & "]", _WkDirPth, 3)
+
+                        ' ディレクトリ階層作り直し用変数
+                        _ListMake.Add(_WkNode.FullPath)
+                        ' The zip node and each entry folder go into _ListMake, so BeforeExpand never
+                        ' scans them as folders. The archive's whole folder tree is built here in one
+                        ' pass. Dictionary.Add throws on a key already present, and the rest of this
+                        ' archive is then left out.
+                        _DctRedirect.Add(_WkNode.FullPath, _WkDirPth & "::\")
+
+                        ' zip読み込み
+                        _Zip = Ionic.Zip.ZipFile.Read(_WkDirPth, _Opt)
+
+                        ' _Opt decodes entry names as Shift_JIS, as set in the constructor.
+                        Using _Zip
+                            If _Zip Is Nothing = False Then
+                                ' 下位ディレクトリを展開
+                                For Each _ZipCurrent In _Zip
+                                    If _ZipCurrent IsNot Nothing AndAlso _ZipCurrent.IsDirectory Then
+                                        'ディレクトリ名の取得
+                                        ReWkDirDwn = _ZipCurrent.FileName.Replace("/", "\").Substring(_ZipCurrent.FileName.IndexOf("\") + 1)
+                                        ' Directory entries end with a separator, which is dropped before
+                                        ' the path goes to _AddNode. When the name holds no backslash,
+                                        ' IndexOf gives -1 and the whole name is kept. For example,
+                                        ' "docs/img/" becomes "docs\img", nested as "img" under "docs".
+                                        If ReWkDirDwn <> "" Then
+                                            ReWkDirDwn = ReWkDirDwn.Substring(0, ReWkDirDwn.Length - 1)
+                                            _NdTopl = _AddNode(_WkNode.FullPath & "\" & ReWkDirDwn, _WkDirPth, 3)
+
+                                            ' ディレクトリ階層作り直し用変数
+                                            _ListMake.Add(_NdTopl.FullPath)
+                                            _DctRedirect.Add(_NdTopl.FullPath, _WkDirPth & "::" & ReWkDirDwn)
+                                        End If
+                                    End If
+                                Next
+                            End If
+                        End Using
                     End If
-                End If
+                Catch ex As Exception
+                    _LogOut(ex)
+                End Try
             Next
 
             ' Pending window messages run here, so other handlers of this control may run before
@@ -706,6 +714,9 @@ Public Class OzDirTreeViewBase
                         ' Open icons sit four places after their closed ones in _IL. So types 0
                         ' (folder), 1 (shortcut) and 3 (zip) use 4, 5 and 7 when selected.
                         _WkNode.SelectedImageIndex = _Type + 4
+                        ' An archive folder that has no entry of its own is made here as a parent,
+                        ' and is recorded as built so that expanding it never scans the .zip file.
+                        If _Type = 3 Then _ListMake.Add(_WkNode.FullPath)
                     End If
                 End If
             Next
@@ -729,7 +740,7 @@ Public Class OzDirTreeViewBase
         ' 引数 _Dir             ディレクトリ名(フルパス)
         ' 戻り値                True = 確認OK, False = 確認NG
 
-        Dim _WkCur As WindowsIdentity
+        Dim _WkCur As WindowsIdentity = Nothing
         Dim _WkPrc As WindowsPrincipal
         Dim _WkAcl As DirectorySecurity
         Dim attr As FileAttributes
@@ -773,6 +784,9 @@ Public Class OzDirTreeViewBase
             Return False
         Catch ex As Exception
             _LogOut(ex)
+        Finally
+            ' The identity holds a token handle, released on every way out.
+            If _WkCur IsNot Nothing Then _WkCur.Dispose()
         End Try
 
         Return True
@@ -850,10 +864,10 @@ Public Class OzDirTreeViewBase
                     ' 読み込みながら分割する
                     Do While _StmInp.Peek() > -1
                         _WkSrt = _StmInp.ReadLine
-                        _WkAry = _WkSrt.Split(",")
-                        ' Each line is "count,path". A line without a comma, a count that is not a
-                        ' number, or a repeated path throws, and the rest of the file is not
-                        ' loaded.
+                        _WkAry = _WkSrt.Split(New Char() {","c}, 2)
+                        ' Each line is "count,path", split at the first comma only, so a path may
+                        ' hold commas. A line without a comma, a count that is not a number, or a
+                        ' repeated path throws, and the rest of the file is not loaded.
                         _DctHist.Add(_WkAry(1), CInt(_WkAry(0)))
                     Loop
                 End Using 'ファイルを閉じる
@@ -1178,9 +1192,9 @@ Public Class OzDirTreeViewBase
 
             If Path.GetExtension(_SelDir).ToLower = ".lnk" Then
                 _EventData.DirectoryLink = True
-                ' For a dropped shortcut, the path must be a key of _DctRedirect; otherwise the
-                ' lookup throws and no event is raised.
-                _EventData.LinkDirectory = _DctRedirect(_SelDir)
+                ' A shortcut node's key is its path with the file name in brackets, as _MakSubNode
+                ' adds it: "C:\x\a.lnk" is found as "C:\x\[a.lnk]".
+                _EventData.LinkDirectory = _DctRedirect(_SelDir.Insert(_SelDir.LastIndexOf("\") + 1, "[") & "]")
             Else
                 _EventData.DirectoryLink = False
                 _EventData.LinkDirectory = ""

@@ -171,6 +171,12 @@ Public Class OzDirTreeViewTests
             _Zip.AddDirectoryByName("docs/img")
             _Zip.Save("C:/zip/a.zip")
         End Using
+        ' An archive with no entry for a parent folder, and one that is not a zip at all
+        Using _Zip As New Ionic.Zip.ZipFile
+            _Zip.AddDirectoryByName("top/sub")
+            _Zip.Save("C:/zip/b.zip")
+        End Using
+        File.WriteAllText("C:/zip/bad.zip", "not a zip")
         Dim _Off = _Show()
         _Off.OzSelectedDirectory = "C:\zip"
         Assert.Equal(New String() {"z"}, _Texts(_Off.SelectedNode))
@@ -178,6 +184,12 @@ Public Class OzDirTreeViewTests
         Dim _DTV = _Show()
         _DTV.OzEnableZip = True
         _DTV.OzSelectedDirectory = "C:\zip"
+        ' The corrupt archive leaves its siblings listed, and each archive is closed once read.
+        Assert.Equal(New String() {"[a.zip]", "[b.zip]", "[bad.zip]", "z"}, _Texts(_DTV.SelectedNode))
+        File.Open("C:/zip/a.zip", FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
+        Dim _Top = _Child(_Child(_DTV.SelectedNode, "[b.zip]"), "top")
+        _Top.Expand()
+        Assert.Equal(New String() {"sub"}, _Texts(_Top))
         Dim _Arc = _Child(_DTV.SelectedNode, "[a.zip]")
         Dim _Img = _Child(_Child(_Arc, "docs"), "img")
         _DTV.SelectedNode = _Arc
@@ -207,6 +219,7 @@ Public Class OzDirTreeViewTests
 
     <Fact> Public Sub DroppedFolderBecomesTheSelectedFolder()
         _MkTree("C:\drop", "d1\d2")
+        _MkLink("C:\drop\to.lnk", "C:\drop\d1")
         Dim _DTV = _Show()
         _DTV.OzSelectedDirectory = "C:\drop"
         Dim _Data As New DataObject(DataFormats.FileDrop, New String() {"C:\drop\d1"})
@@ -214,6 +227,12 @@ Public Class OzDirTreeViewTests
         Assert.Equal("C:\drop\d1", _DTV.SelectedNode.FullPath)
         Assert.Equal("C:\drop\d1", _DTV.OzSelectedDirectory)
         Assert.Equal("C:\drop\d1", _Dirs.Last().SelectedDirectory)
+        ' A dropped folder shortcut reports its target.
+        _Data = New DataObject(DataFormats.FileDrop, New String() {"C:\drop\to.lnk"})
+        _Invoke(_Inner(_DTV), GetType(Control), "OnDragDrop", New DragEventArgs(_Data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        Assert.Equal("C:\drop\to.lnk", _Dirs.Last().SelectedDirectory)
+        Assert.True(_Dirs.Last().DirectoryLink)
+        Assert.Equal("C:\drop\d1".Replace("\"c, Path.DirectorySeparatorChar), _Dirs.Last().LinkDirectory)
     End Sub
 
     <Fact> Public Sub HistoryMenuRecordsCountsAndGoesToFolders()
