@@ -611,12 +611,10 @@ Public Class OzDirTreeViewBase
                         ' zipファイル
                         _WkNode = _AddNode(_SelNode.FullPath & "\[" & Path.GetFileName(_WkDirPth) & "]", _WkDirPth, 3)
 
-                        ' ディレクトリ階層作り直し用変数
-                        _ListMake.Add(_WkNode.FullPath)
-                        ' The zip node and each entry folder go into _ListMake, so BeforeExpand never
-                        ' scans them as folders. The archive's whole folder tree is built here in one
-                        ' pass. Dictionary.Add throws on a key already present, and the rest of this
-                        ' archive is then left out.
+                        ' The zip node and each entry folder go into _ListMake as _AddNode makes them,
+                        ' so BeforeExpand never scans them as folders. The archive's whole folder tree
+                        ' is built here in one pass. Dictionary.Add throws on a key already present,
+                        ' and the rest of this archive is then left out.
                         _DctRedirect.Add(_WkNode.FullPath, _WkDirPth & "::\")
 
                         ' zip読み込み
@@ -637,9 +635,6 @@ Public Class OzDirTreeViewBase
                                         If ReWkDirDwn <> "" Then
                                             ReWkDirDwn = ReWkDirDwn.Substring(0, ReWkDirDwn.Length - 1)
                                             _NdTopl = _AddNode(_WkNode.FullPath & "\" & ReWkDirDwn, _WkDirPth, 3)
-
-                                            ' ディレクトリ階層作り直し用変数
-                                            _ListMake.Add(_NdTopl.FullPath)
                                             _DctRedirect.Add(_NdTopl.FullPath, _WkDirPth & "::" & ReWkDirDwn)
                                         End If
                                     End If
@@ -714,8 +709,8 @@ Public Class OzDirTreeViewBase
                         ' Open icons sit four places after their closed ones in _IL. So types 0
                         ' (folder), 1 (shortcut) and 3 (zip) use 4, 5 and 7 when selected.
                         _WkNode.SelectedImageIndex = _Type + 4
-                        ' An archive folder that has no entry of its own is made here as a parent,
-                        ' and is recorded as built so that expanding it never scans the .zip file.
+                        ' Archive nodes, parents with no entry of their own among them, are recorded
+                        ' as built, so that expanding one never scans the .zip file.
                         If _Type = 3 Then _ListMake.Add(_WkNode.FullPath)
                     End If
                 End If
