@@ -112,7 +112,7 @@ Partial Public Class OzDirTreeView
     ''' <summary>
     ''' Node clicks are forwarded the same way, with this control as sender.
     ''' </summary>
-    Private Sub _TV_OzNodeCliced(ByVal sender As Object, ByVal e As OzDirectoryChangedEventArgs) Handles _TV._OzNodeClicked
+    Private Sub _TV_OzNodeClicked(ByVal sender As Object, ByVal e As OzDirectoryChangedEventArgs) Handles _TV._OzNodeClicked
         Try
             'イベント発生
             Dim er As New OzDirectoryChangedEventArgs
@@ -148,7 +148,7 @@ Partial Public Class OzDirTreeView
             _LogOut(ex)
         End Try
     End Sub
-    Private Sub _DriveButton_CheckChang(ByVal sender As Object, ByVal e As EventArgs) Handles _B_C.CheckedChanged, _B_S.CheckedChanged, _B_Z.CheckedChanged, _B_Y.CheckedChanged, _B_X.CheckedChanged, _B_W.CheckedChanged, _B_V.CheckedChanged, _B_U.CheckedChanged, _B_T.CheckedChanged, _B_R.CheckedChanged, _B_Q.CheckedChanged, _B_P.CheckedChanged, _B_O.CheckedChanged, _B_N.CheckedChanged, _B_M.CheckedChanged, _B_L.CheckedChanged, _B_K.CheckedChanged, _B_J.CheckedChanged, _B_I.CheckedChanged, _B_H.CheckedChanged, _B_G.CheckedChanged, _B_F.CheckedChanged, _B_E.CheckedChanged, _B_D.CheckedChanged, _B_B.CheckedChanged, _B_A.CheckedChanged
+    Private Sub _DriveButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _B_C.CheckedChanged, _B_S.CheckedChanged, _B_Z.CheckedChanged, _B_Y.CheckedChanged, _B_X.CheckedChanged, _B_W.CheckedChanged, _B_V.CheckedChanged, _B_U.CheckedChanged, _B_T.CheckedChanged, _B_R.CheckedChanged, _B_Q.CheckedChanged, _B_P.CheckedChanged, _B_O.CheckedChanged, _B_N.CheckedChanged, _B_M.CheckedChanged, _B_L.CheckedChanged, _B_K.CheckedChanged, _B_J.CheckedChanged, _B_I.CheckedChanged, _B_H.CheckedChanged, _B_G.CheckedChanged, _B_F.CheckedChanged, _B_E.CheckedChanged, _B_D.CheckedChanged, _B_B.CheckedChanged, _B_A.CheckedChanged
         Try
             Dim _Chbx As CheckBox = CType(sender, CheckBox)
             ' Button names are "_B_" plus one letter, so index 3 is the drive letter: "_B_D" gives

@@ -839,7 +839,7 @@ Public Class OzDirTreeViewBase
 
     Private Sub _MakHist(ByVal _Folder As String)
 
-        Dim _WkSrt As String
+        Dim _WkStr As String
         Dim _WkAry() As String
         Dim _StmInp As StreamReader
         Dim _StmOut As StreamWriter
@@ -858,8 +858,8 @@ Public Class OzDirTreeViewBase
                 Using _StmInp
                     ' 読み込みながら分割する
                     Do While _StmInp.Peek() > -1
-                        _WkSrt = _StmInp.ReadLine
-                        _WkAry = _WkSrt.Split(New Char() {","c}, 2)
+                        _WkStr = _StmInp.ReadLine
+                        _WkAry = _WkStr.Split(New Char() {","c}, 2)
                         ' Each line is "count,path", split at the first comma only, so a path may
                         ' hold commas. A line without a comma, a count that is not a number, or a
                         ' repeated path throws, and the rest of the file is not loaded.

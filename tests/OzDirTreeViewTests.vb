@@ -60,8 +60,8 @@ Public Class OzDirTreeViewTests
         Return (From _Nd As TreeNode In _Node.Nodes Select _Nd.Text).ToArray()
     End Function
 
-    Private Shared Sub _Invoke(ByVal _Target As Object, ByVal _Type As Type, ByVal _Method As String, ByVal _Args As Object)
-        _Type.GetMethod(_Method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_Target, New Object() {_Args})
+    Private Shared Sub _Invoke(ByVal _Target As Object, ByVal _Type As Type, ByVal _Method As String, ByVal _Arg As Object)
+        _Type.GetMethod(_Method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_Target, New Object() {_Arg})
         Application.DoEvents()
     End Sub
 
