@@ -255,14 +255,14 @@ Partial Public Class OzDirTreeView
                 ' runs the drive handler, which calls this setter again with that drive's
                 ' remembered directory and overwrites _SelDir; the tree is then given the original
                 ' request, not the remembered one.
-                Dim _Val As Object = _SelDir
+                Dim _Val As String = _SelDir
                 ' A path on another drive first checks that drive's button, so the tree switches
                 ' drive before the directory is set.
                 If _SelDir.Substring(0, 1) <> _SelDrv Then
                     Dim _Chk As CheckBox = _GetChkB("_B_" & _SelDir.Substring(0, 1))
                     _Chk.Checked = True
                 End If
-                _TV._OzSelectedDirectory = CStr(_Val)
+                _TV._OzSelectedDirectory = _Val
                 _TV.SelectedNode.EnsureVisible()
             Catch ex As Exception
                 _SelDir = _TV._OzSelectedDirectory
@@ -504,7 +504,6 @@ Partial Public Class OzDirTreeView
             Me.AllowDrop = True
             Me.BackColor = Color.White
             _BmpSel = Nothing
-            Dim _Ast As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
             _Bmp1 = My.Resources._DrvImg1
             _Bmp2 = My.Resources._DrvImg2
             _Bmp3 = My.Resources._DrvImg3
@@ -513,7 +512,7 @@ Partial Public Class OzDirTreeView
             Dim _SDid() As String = Environment.GetLogicalDrives
             For _Cnt As Integer = 0 To _SDid.Length - 1
                 _DrvNm = _SDid(_Cnt)
-                Dim _Drv As String = _DrvNm.ToString.Substring(0, 1).ToUpper  'ドライブ名
+                Dim _Drv As String = _DrvNm.Substring(0, 1).ToUpper  'ドライブ名
                 ' Each drive present at start gets its root as remembered directory, keyed by the
                 ' upper-case letter. GetLogicalDrives names end in a backslash, so "C:\" is stored
                 ' as "C:\\".
@@ -649,11 +648,9 @@ Partial Public Class OzDirTreeView
     ''' </summary>
     Public Function _GetChkB(ByVal _ChkBName As String) As CheckBox
         Try
-            Dim _RslChkB As CheckBox = Nothing
             Dim _ArrCont() As Control = Me.Controls.Find(_ChkBName, True)
             If _ArrCont.Length > 0 Then
-                _RslChkB = CType(_ArrCont(0), CheckBox)
-                Return _RslChkB
+                Return CType(_ArrCont(0), CheckBox)
             End If
         Catch ex As Exception
             _LogOut(ex)
