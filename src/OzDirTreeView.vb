@@ -657,7 +657,7 @@ Partial Public Class OzDirTreeView
         End Try
         Return Nothing
     End Function
-    ''' <summary>デバッグコンピもキングにエラーダンプを送る</summary>
+    ''' <summary>デバッグ出力にエラーダンプを送る</summary>
     ''' <param name="_OutEx">エラー例外情報</param>
     ''' <remarks></remarks>
     Public Sub _LogOut(ByVal _OutEx As Exception)

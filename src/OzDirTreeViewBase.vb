@@ -15,8 +15,8 @@ Public Class OzDirTreeViewBase
     Private _SelDrv As String                                 ' 選択ドライブ
     Private _SelDir As String                                 ' 選択ディレクトリ
     Private _SelNd As String                                  ' 選択ノード
-    Private _PrvDrv As String                                 ' 選択ドライブ
-    Private _PrvDir As String                                 ' 選択ディレクトリ
+    Private _PrvDrv As String                                 ' 前回の選択ドライブ
+    Private _PrvDir As String                                 ' 前回クリックしたディレクトリ
     Private _SchPath(0) As String                             ' ディレクトリ階層
     Private _Flt As String                                    ' 検索パターン
     ''' <summary>
@@ -343,7 +343,7 @@ Public Class OzDirTreeViewBase
 
     Private Sub _MakTree()
 
-        ' ********** ツリー表示イベント (Public) ************************
+        ' ********** ツリー表示イベント (Private) ***********************
         Try
             ' While _NoChk is True, the property setters and AfterSelect do nothing, so rebuilding
             ' the nodes raises no directory events.
@@ -420,7 +420,7 @@ Public Class OzDirTreeViewBase
             ' 空またはthumbsならExit
             If _WkDirPar = "" OrElse (_EnbThumb = False AndAlso _WkDirPar.ToLower = "\thumbs") Then Exit Sub
 
-            ' ショートカットである/かを取る
+            ' ショートカットなら末尾の\を取る
             If Path.GetExtension(_WkDirPar).ToLower = ".lnk" OrElse Path.GetExtension(_WkDirPar).ToLower = ".lnk\" Then
                 ' Shortcut paths lose a trailing backslash, so the ".lnk" extension test and
                 ' CreateShortcut below see the file name.
@@ -460,10 +460,10 @@ Public Class OzDirTreeViewBase
                 Exit Sub
             End If
 
-            ' 既に開いたedノードならExit
+            ' 既に開いたノードならExit
             If _ListMake.IndexOf(_WkFullPath.ToLower) > -1 Then Exit Sub
 
-            ' リストにワークモードを追加
+            ' リストにワークパスを追加
             _ListMake.Add(_WkFullPath.ToLower)
 
             ' ノードのクリア
@@ -537,7 +537,7 @@ Public Class OzDirTreeViewBase
                         ' 子ディレクトリのエントリを設定
                         EnuDir = My.Computer.FileSystem.GetDirectories(_WkDirPth)
 
-                        ' 子ディレクトリの存在するディレクトリに[+]を表示 (*..._ListMakeに存在しないノードならすべてのディレクトリをカウントしていまう)
+                        ' 子ディレクトリの存在するディレクトリに[+]を表示 (*..._ListMakeに存在しないノードならすべてのディレクトリをカウントしてしまう)
                         If EnuDir.Count > 0 Then
                             ' A "_Dummy" child only makes the [+] appear. _MakSubNode clears it before
                             ' adding the real children on expansion.
@@ -578,7 +578,7 @@ Public Class OzDirTreeViewBase
                         ' 子ディレクトリのエントリを設定
                         EnuDir = My.Computer.FileSystem.GetDirectories(LnkDir)
 
-                        ' 子ディレクトリの存在するディレクトリに[+]を表示 (*..._ListMakeに存在しないノードならすべてのディレクトリをカウントしていまう)
+                        ' 子ディレクトリの存在するディレクトリに[+]を表示 (*..._ListMakeに存在しないノードならすべてのディレクトリをカウントしてしまう)
                         If EnuDir.Count > 0 Then
                             _Fnd = 0
                             For Each EachDir In EnuDir
@@ -792,7 +792,7 @@ Public Class OzDirTreeViewBase
         ' ********** ディレクトリの選択 (Private) ***********************
         ' 引数 _WkDir           選択ディレクトリ(フルパス)
 
-        Dim _Wk() As String                                 ' ワークスリング配列
+        Dim _Wk() As String                                 ' ワークストリング配列
         Dim _WkDirStr As String                             ' ワークディレクトリ・ノード(逐次)
         Dim _WkNode As TreeNode                             ' ワークノード
         Dim _EachNode As TreeNode                           ' １ノード

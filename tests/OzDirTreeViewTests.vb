@@ -1,4 +1,4 @@
-' The jobs of OzDirTreeView, each through the control on a shown form, on folders made under the
+' What OzDirTreeView does, each through the control on a shown form, on folders made under the
 ' "C:" folder of the working directory, which stands in for drive C (MONO_IOMAP=all).
 Imports System.Reflection
 Imports OzDirTV
@@ -88,7 +88,7 @@ Public Class OzDirTreeViewTests
         End Using
     End Sub
 
-    '****** Jobs ******
+    '****** Features ******
 
     <Fact> Public Sub FolderTreeListsSubfoldersSortedWithPlusOnlyWhereThereAreSome()
         _MkTree("C:\tree", "c", "a\x", "b")
@@ -273,7 +273,7 @@ Public Class OzDirTreeViewTests
         Assert.Equal(20, _DTV.Controls.Find("_FLP", True)(0).Height)
     End Sub
 
-    '****** Rules the jobs rest on ******
+    '****** Rules the features rest on ******
 
     <Fact> Public Sub SelectedDirectoryIgnoresEmptyInputAndEachDriveKeepsItsFolder()
         _MkTree("C:\navr", "n")
